@@ -1,4 +1,3 @@
-Imports System.ComponentModel
 Imports System.Xml.Serialization
 
 ''' <summary>
@@ -23,33 +22,36 @@ Public Class ControlInfo
 
     ' XmlSerializer cannot write a Font and writes a Color as an empty element, so the font and the
     ' colours go into the file as the framework converters' invariant strings.
+    Private Shared ReadOnly ColorConverter As New ColorConverter
+    Private Shared ReadOnly FontConverter As New FontConverter
+
     <XmlElement("BackColor")>
     Public Property BackColorText As String
         Get
-            Return TypeDescriptor.GetConverter(GetType(Color)).ConvertToInvariantString(BackColor)
+            Return ColorConverter.ConvertToInvariantString(BackColor)
         End Get
         Set(value As String)
-            BackColor = TypeDescriptor.GetConverter(GetType(Color)).ConvertFromInvariantString(value)
+            BackColor = ColorConverter.ConvertFromInvariantString(value)
         End Set
     End Property
 
     <XmlElement("Font")>
     Public Property FontText As String
         Get
-            Return TypeDescriptor.GetConverter(GetType(Font)).ConvertToInvariantString(Font)
+            Return FontConverter.ConvertToInvariantString(Font)
         End Get
         Set(value As String)
-            Font = TypeDescriptor.GetConverter(GetType(Font)).ConvertFromInvariantString(value)
+            Font = FontConverter.ConvertFromInvariantString(value)
         End Set
     End Property
 
     <XmlElement("ForeColor")>
     Public Property ForeColorText As String
         Get
-            Return TypeDescriptor.GetConverter(GetType(Color)).ConvertToInvariantString(ForeColor)
+            Return ColorConverter.ConvertToInvariantString(ForeColor)
         End Get
         Set(value As String)
-            ForeColor = TypeDescriptor.GetConverter(GetType(Color)).ConvertFromInvariantString(value)
+            ForeColor = ColorConverter.ConvertFromInvariantString(value)
         End Set
     End Property
 
