@@ -94,6 +94,8 @@ Public Class ControlManager
         ' When there is no saved file, the form is left unchanged.
         If (My.Computer.FileSystem.FileExists(ConfigFilePath) = True) Then
             lstCtlInfo = Deserialize(Of List(Of ControlInfo))(ConfigFilePath)
+            ' A file of another kind gives Nothing and, like a missing file, changes nothing.
+            If (lstCtlInfo Is Nothing) Then Exit Sub
 
             For Each Item In lstCtlInfo
                 ' Entries are matched by name, not by position. A child control that has the same
@@ -368,12 +370,13 @@ Public Class ControlManager
             .CloseOutput = True
         End With
         ' An existing file at this path is overwritten.
-        Dim output As XmlWriter = XmlWriter.Create(FilePath, settings)
-        writer.Serialize(output, objToSave)
-        With output
-            .Flush()
-            .Close()
-        End With
+        Using output As XmlWriter = XmlWriter.Create(FilePath, settings)
+            writer.Serialize(output, objToSave)
+            With output
+                .Flush()
+                .Close()
+            End With
+        End Using
     End Sub
 
     ''' <summary>
@@ -384,21 +387,22 @@ Public Class ControlManager
 
         ' FileMode.Open throws if the file is missing, so RestoreProperties checks FileExists
         ' first.
-        Dim strmFile As New FileStream(FilePath, FileMode.Open)
-        Dim xmlRdr = New XmlTextReader(strmFile)
-        ' Stops the reader from resolving external DTDs or entities referenced by the file.
-        xmlRdr.XmlResolver = Nothing
+        Using strmFile As New FileStream(FilePath, FileMode.Open)
+            Dim xmlRdr = New XmlTextReader(strmFile)
+            ' Stops the reader from resolving external DTDs or entities referenced by the file.
+            xmlRdr.XmlResolver = Nothing
 
-        ' When the root element does not match List(Of ControlInfo), this returns Nothing instead
-        ' of throwing.
-        If (reader.CanDeserialize(xmlRdr)) Then
-            Dim returnValue = DirectCast(reader.Deserialize(xmlRdr), T)
-            xmlRdr.Close()
-            Return returnValue
-        Else
-            xmlRdr.Close()
-            Return Nothing
-        End If
+            ' When the root element does not match List(Of ControlInfo), this returns Nothing instead
+            ' of throwing.
+            If (reader.CanDeserialize(xmlRdr)) Then
+                Dim returnValue = DirectCast(reader.Deserialize(xmlRdr), T)
+                xmlRdr.Close()
+                Return returnValue
+            Else
+                xmlRdr.Close()
+                Return Nothing
+            End If
+        End Using
     End Function
 
 End Class
